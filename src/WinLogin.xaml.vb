@@ -1,0 +1,168 @@
+Imports System
+Imports System.IO.IsolatedStorage
+Imports System.Runtime.Serialization.Formatters.Binary
+Imports System.Security.Cryptography
+Imports System.Text.Encoding
+Imports MyMusicLessons.TordeBexService
+Imports System.Windows
+Imports System.Windows.Input
+
+
+Public Class WinLogin
+
+    Dim clientSvc As TordeBexService.MuservClient
+
+
+    Private Sub btOK_Click(sender As Object, e As EventArgs)
+        Dim asyncloginst As New Background.SimpleBG
+        asyncloginst.m_dialogowner = Me
+        AddHandler asyncloginst.TriggerEvent, AddressOf Dialogfinished_login
+
+        asyncloginst.ExecuteAsync()
+
+        btOK.IsEnabled = False
+    End Sub
+
+#Region "asychronous login"
+
+#End Region
+
+
+    Delegate Sub AfterloginDelegate(ByVal msg As String, ByVal win As WinOpener, ByVal login As WinLogin)
+    Delegate Sub AftermyWin(ByVal msg As String, ByVal win As WinOpener, ByVal login As WinLogin)
+
+    Private Sub StartmyWin(ByVal msg As String, ByVal win As WinOpener, ByVal login As WinLogin)
+        If win.InvokeRequired Then
+            Dim d As New AftermyWin(AddressOf StartmyWin)
+            win.BeginInvoke(d, New Object() {msg, win, login})
+        Else
+            win.Show()
+            win.Tag = login.Tag
+            login.Close()
+
+        End If
+    End Sub
+    Private Sub Aftermylogin(ByVal msg As String, ByVal win As WinOpener, ByVal login As WinLogin)
+        Label_warn.Content = msg
+        If btOK.Dispatcher.CheckAccess = True Then
+            btOK.IsEnabled = True
+        Else
+            'wird von einem anderen Thread aufgerufen
+            Dim d As New AfterloginDelegate(AddressOf Aftermylogin)
+            btOK.Dispatcher.Invoke(d, New Object() {msg, win, login})
+        End If
+        If msg = "Login okay" Then
+            My.Windows.WinOpener = win
+
+            StartmyWin(msg, win, login)
+        End If
+    End Sub
+
+    Private Sub Dialogfinished_login(sender As Object, evt As Background.Simple_BEventArgs)
+        Aftermylogin(evt.msg, evt.dialog, evt.login)
+    End Sub
+
+    Private Sub WinLogin_Loaded(sender As Object, e As RoutedEventArgs)
+        If tb_user.Text = "" Then
+            tb_user.Focus()
+        End If
+    End Sub
+
+    Private Sub WinLogin_Initialized(sender As Object, e As EventArgs)
+
+    End Sub
+
+    Private Sub tb_user_PreviewKeyDown(sender As Object, e As KeyEventArgs)
+        If e.Key = Key.Enter Then
+            tb_password.Focus()
+        End If
+    End Sub
+
+    Private Sub tb_password_PreviewKeyDown(sender As Object, e As KeyEventArgs)
+        If e.Key = Key.Enter Then
+            tb_height.Focus()
+        End If
+    End Sub
+
+    Private Sub tb_height_PreviewKeyDown(sender As Object, e As KeyEventArgs)
+        If e.Key = Key.Enter Then
+            btOK.Focus()
+            btOK_Click(Me, New EventArgs)
+        End If
+    End Sub
+End Class
+
+Namespace Background
+Public Class Simple_BEventArgs
+    Inherits EventArgs
+    Public msg As String
+    Public dialog As WinOpener
+    Public login As WinLogin
+
+    Public Sub New(ByVal msg As String, ByVal dialog As WinOpener, ByVal login As WinLogin)
+        Me.msg = msg
+        Me.dialog = dialog
+        Me.login = login
+
+    End Sub
+End Class
+
+
+Public Class SimpleBG
+
+    Delegate Sub SimpleBGDelegate()
+
+    Public Event TriggerEvent As EventHandler(Of Simple_BEventArgs)
+
+    Public m_dialogowner As WinLogin
+    Dim winOeffnen As New WinOpener()
+    Dim msgx As String
+    Public Sub DoBackGround()
+        Try
+            winOeffnen.clientSvc = ConnectandOpentdb.Mythread()
+
+
+            Dim mypw As String
+
+            Dim mySALT As String
+            mySALT = ConnectandOpentdb.ReadSalt()
+
+            mypw = ConnectandOpentdb.asMD5(m_dialogowner.tb_password.Password + mySALT)
+            Dim iProfDetailNr As Integer = 0 'Startwert, falls es zu einem Fehler kommt bleibt das Programm auf der Anmeldeseite
+            Try    'prüfe ob die Serververbindung funktionert
+                iProfDetailNr = winOeffnen.clientSvc.GetAllMyProfiles(m_dialogowner.tb_user.Text, mypw, False, 1) 'get last chosen lesson
+            Catch
+                ' fehler im Verbindungsaufbau: die login-seite bleibt offen
+            End Try
+
+            Debug.Print("iProfDetailNr =" + CStr(iProfDetailNr))
+            m_dialogowner.InstrInfo = ""
+            msgx = ""
+            If iProfDetailNr < 1 Then  'user oder Passwort falsch
+                msgx = "User or Password not authorized"
+            Else
+                Dim X = winOeffnen.clientSvc.GetSchuelerDaten(m_dialogowner.tb_user.Text, mypw, False, iProfDetailNr) 'get last chosen lesson
+
+                m_dialogowner.InstrInfo = iProfDetailNr & " - " & X
+
+                If True Then
+                    'erstmal alles auf englisch
+                    msgx = "Login okay"
+                End If
+            End If
+
+            RaiseEvent TriggerEvent(Me, New Simple_BEventArgs(msgx, winOeffnen, m_dialogowner))
+        Catch
+            m_dialogowner.InstrInfo = ""
+            RaiseEvent TriggerEvent(Me, New Simple_BEventArgs("Service at Metanet down", winOeffnen, m_dialogowner))
+        End Try
+
+    End Sub
+
+    Public Sub ExecuteAsync()
+        Dim thecrunch As New SimpleBGDelegate(AddressOf DoBackGround)
+        thecrunch.BeginInvoke(Nothing, Nothing)
+    End Sub
+
+End Class
+End Namespace

@@ -1,0 +1,6 @@
+''' <summary>
+''' Interaktionslogik für WinOpener.xaml
+''' </summary>
+Partial Public Class WinOpener
+
+End Class

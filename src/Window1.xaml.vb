@@ -1,0 +1,6 @@
+''' <summary>
+''' Interaktionslogik für Window1.xaml
+''' </summary>
+Partial Public Class Window1
+
+End Class
