@@ -315,7 +315,7 @@ Partial Public Class CG
     Public Shared Function VideoExists(filename As String) As Boolean
         Dim str As String = s_VideoFolderPath + "\" + filename
         ' Names without a dot get .wmv.
-        If Not str.Contains(".") Then str = str + ".wmv"
+        If Not filename.Contains(".") Then str = str + ".wmv"
         Return IO.File.Exists(str)
     End Function
 
@@ -386,6 +386,24 @@ Partial Public Class CG
         End If
 
         Return res
+    End Function
+
+    ''' <summary>
+    ''' One ProfType per SEP2 record, in GetProfData's field order. Empty or missing text leaves a
+    ''' single empty entry (iID 0) and gives 0; otherwise the number of records read.
+    ''' </summary>
+    Public Shared Function SetMyProfiles(text As String) As Integer
+        tMyProfs = Split(text, SEP2).Select(Function(record) New ProfType(record)).ToArray()
+        Return If(text = "", 0, tMyProfs.Length)
+    End Function
+
+    ''' <summary>
+    ''' One SchuelerDatenType per SEP2 record, in GetSchuelerData's field order. Empty or missing
+    ''' text leaves a single empty entry (iID 0), which FillListSchueler takes as the empty list.
+    ''' </summary>
+    Public Shared Function SetSchueler(text As String) As Integer
+        tSchueler = Split(text, SEP2).Select(Function(record) New SchuelerDatenType(record)).ToArray()
+        Return If(text = "", 0, tSchueler.Length)
     End Function
 
     Public Shared Function SetSchuelerPrivatMode() As Integer
@@ -533,6 +551,16 @@ Partial Public Class CG
         Return tMyProfs(0).iID > 0 And tSchueler(0).iID > 0
     End Function
 End Class
+
+''' <summary>
+''' The codes that CG.GetAppModus returns and WinLogin.LoginModus holds.
+''' </summary>
+Public Enum LoginModes As Short
+    OFFLINE_RECORD = 0 ' offline with no students: private recording
+    ONLINE_GET = 1 ' download
+    OFFLINE_PROCESS = 2 ' offline editing
+    ONLINE_POST = 3 ' upload
+End Enum
 
 Public Structure ProfType
     Public iID As Integer

@@ -138,6 +138,10 @@ Public Class MainWindow
         projektverzeichnis = New DirectoryInfo(CG.s_DataFolderPath)
         'Daten-Ordner erstellen wenn er noch nicht existiert
         If Not projektverzeichnis.Exists Then projektverzeichnis.Create()
+        'Vorlage des Protokolls aus dem Programmordner übernehmen, wenn sie fehlt
+        If Not File.Exists(CG.s_DataFolderPath & "\HTMLTemplate.htm") Then
+            File.Copy(Path.Combine(AppDomain.CurrentDomain.BaseDirectory, "HTMLTemplate.htm"), CG.s_DataFolderPath & "\HTMLTemplate.htm")
+        End If
 
         CG.s_VideoFolderPath = CG.s_MainFolderPath & "\Videos"
         projektverzeichnis = New DirectoryInfo(CG.s_VideoFolderPath)

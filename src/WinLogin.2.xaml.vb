@@ -9,12 +9,12 @@ Partial Public Class WinLogin
     Private Sub Initialisieren()
         Try
 
-            txtEmail.Text = GetSetting("lorlenor", "CadenzoMML", "email", "")
-            pswKennw.Password = CG.TextEncode(GetSetting("lorlenor", "CadenzoMML", "password", ""), True)
-            Dim isteacher As Boolean = GetSetting("lorlenor", "CadenzoMML", "teacher", False)
+            txtEmail.Text = GetSetting(CG.APPNAME, CG.APPSECTION, "email", "")
+            pswKennw.Password = CG.TextEncode(GetSetting(CG.APPNAME, CG.APPSECTION, "password", ""), True)
+            Dim isteacher As Boolean = GetSetting(CG.APPNAME, CG.APPSECTION, "teacher", False)
             If isteacher Then rbtLehrer.IsChecked = True
 
-            Dim iremember As Short = Val(GetSetting("lorlenor", "CadenzoMML", "dataremember", 1))
+            Dim iremember As Short = Val(GetSetting(CG.APPNAME, CG.APPSECTION, "dataremember", 1))
             If iremember = 0 Then rbtRemember0.IsChecked = True
             If iremember = 1 Then rbtRemember1.IsChecked = True
             If iremember = 2 Then rbtRemember2.IsChecked = True
@@ -97,17 +97,17 @@ Partial Public Class WinLogin
             CG.b_Lehrer = isteacher
             CG.s_MyEmail = email
             CG.s_MyPassw = password
-            SaveSetting("lorlenor", "CadenzoMML", "teacher", CStr(isteacher))
+            SaveSetting(CG.APPNAME, CG.APPSECTION, "teacher", CStr(isteacher))
 
             Dim iremember As Short = 0
             If rbtRemember1.IsChecked Then iremember = 1
             If rbtRemember2.IsChecked Then iremember = 2
-            SaveSetting("lorlenor", "CadenzoMML", "dataremember", CStr(iremember))
+            SaveSetting(CG.APPNAME, CG.APPSECTION, "dataremember", CStr(iremember))
 
             If iremember < 2 Then password = ""
             If iremember < 1 Then email = ""
-            SaveSetting("lorlenor", "CadenzoMML", "email", email)
-            SaveSetting("lorlenor", "CadenzoMML", "password", CG.TextEncode(password, False))
+            SaveSetting(CG.APPNAME, CG.APPSECTION, "email", email)
+            SaveSetting(CG.APPNAME, CG.APPSECTION, "password", CG.TextEncode(password, False))
 
             lblInfo.Text = "Anmeldung mit " & CStr(iProfiles) & " Profilen abgeschlossen."
 
@@ -141,17 +141,17 @@ Partial Public Class WinLogin
             CG.b_Lehrer = isteacher
             CG.s_MyEmail = email
             CG.s_MyPassw = password
-            SaveSetting("lorlenor", "CadenzoMML", "teacher", CStr(isteacher))
+            SaveSetting(CG.APPNAME, CG.APPSECTION, "teacher", CStr(isteacher))
 
             Dim iremember As Short = 0
             If rbtRemember1.IsChecked Then iremember = 1
             If rbtRemember2.IsChecked Then iremember = 2
-            SaveSetting("lorlenor", "CadenzoMML", "dataremember", CStr(iremember))
+            SaveSetting(CG.APPNAME, CG.APPSECTION, "dataremember", CStr(iremember))
 
             If iremember < 2 Then password = ""
             If iremember < 1 Then email = ""
-            SaveSetting("lorlenor", "CadenzoMML", "email", email)
-            SaveSetting("lorlenor", "CadenzoMML", "password", CG.TextEncode(password, False))
+            SaveSetting(CG.APPNAME, CG.APPSECTION, "email", email)
+            SaveSetting(CG.APPNAME, CG.APPSECTION, "password", CG.TextEncode(password, False))
 
         Catch ex As Exception
 

@@ -8,9 +8,10 @@ Imports System.Windows
 Imports System.Windows.Input
 
 
-Public Class WinLogin
+Partial Public Class WinLogin
 
-    Dim clientSvc As TordeBexService.MuservClient
+    Dim clientSvc As TordeBexService.MuservSoapClient
+    Public InstrInfo As String
 
 
     Private Sub btOK_Click(sender As Object, e As EventArgs)
@@ -20,21 +21,17 @@ Public Class WinLogin
 
         asyncloginst.ExecuteAsync()
 
-        btOK.IsEnabled = False
+        btnLogin.IsEnabled = False
     End Sub
-
-#Region "asychronous login"
-
-#End Region
 
 
     Delegate Sub AfterloginDelegate(ByVal msg As String, ByVal win As WinOpener, ByVal login As WinLogin)
     Delegate Sub AftermyWin(ByVal msg As String, ByVal win As WinOpener, ByVal login As WinLogin)
 
     Private Sub StartmyWin(ByVal msg As String, ByVal win As WinOpener, ByVal login As WinLogin)
-        If win.InvokeRequired Then
+        If Not win.Dispatcher.CheckAccess Then
             Dim d As New AftermyWin(AddressOf StartmyWin)
-            win.BeginInvoke(d, New Object() {msg, win, login})
+            win.Dispatcher.BeginInvoke(d, New Object() {msg, win, login})
         Else
             win.Show()
             win.Tag = login.Tag
@@ -43,13 +40,13 @@ Public Class WinLogin
         End If
     End Sub
     Private Sub Aftermylogin(ByVal msg As String, ByVal win As WinOpener, ByVal login As WinLogin)
-        Label_warn.Content = msg
-        If btOK.Dispatcher.CheckAccess = True Then
-            btOK.IsEnabled = True
+        lblInfo.Text = msg
+        If btnLogin.Dispatcher.CheckAccess = True Then
+            btnLogin.IsEnabled = True
         Else
             'wird von einem anderen Thread aufgerufen
             Dim d As New AfterloginDelegate(AddressOf Aftermylogin)
-            btOK.Dispatcher.Invoke(d, New Object() {msg, win, login})
+            btnLogin.Dispatcher.Invoke(d, New Object() {msg, win, login})
         End If
         If msg = "Login okay" Then
             My.Windows.WinOpener = win
@@ -62,35 +59,55 @@ Public Class WinLogin
         Aftermylogin(evt.msg, evt.dialog, evt.login)
     End Sub
 
-    Private Sub WinLogin_Loaded(sender As Object, e As RoutedEventArgs)
-        If tb_user.Text = "" Then
-            tb_user.Focus()
-        End If
-    End Sub
-
     Private Sub WinLogin_Initialized(sender As Object, e As EventArgs)
 
     End Sub
 
     Private Sub tb_user_PreviewKeyDown(sender As Object, e As KeyEventArgs)
         If e.Key = Key.Enter Then
-            tb_password.Focus()
+            pswKennw.Focus()
         End If
     End Sub
 
     Private Sub tb_password_PreviewKeyDown(sender As Object, e As KeyEventArgs)
         If e.Key = Key.Enter Then
-            tb_height.Focus()
+            rbtSchueler.Focus()
         End If
     End Sub
 
     Private Sub tb_height_PreviewKeyDown(sender As Object, e As KeyEventArgs)
         If e.Key = Key.Enter Then
-            btOK.Focus()
+            btnLogin.Focus()
             btOK_Click(Me, New EventArgs)
         End If
     End Sub
 End Class
+
+#Region "asychronous login"
+Module ConnectandOpentdb
+
+    Function Mythread() As TordeBexService.MuservSoapClient
+        Return New TordeBexService.MuservSoapClient
+    End Function
+
+    ''' <summary>The salt kept in isolated storage, "" where none is kept.</summary>
+    Function ReadSalt() As String
+        Using store As IsolatedStorageFile = IsolatedStorageFile.GetUserStoreForAssembly()
+            If Not store.FileExists("salt") Then Return ""
+            Using stream As New IsolatedStorageFileStream("salt", IO.FileMode.Open, store)
+                Return CStr(New BinaryFormatter().Deserialize(stream))
+            End Using
+        End Using
+    End Function
+
+    ''' <summary>Hex MD5 of the text's UTF-8 bytes.</summary>
+    Function asMD5(text As String) As String
+        Using md5Hash As MD5 = MD5.Create()
+            Return BitConverter.ToString(md5Hash.ComputeHash(UTF8.GetBytes(text))).Replace("-", "").ToLower()
+        End Using
+    End Function
+End Module
+#End Region
 
 Namespace Background
 Public Class Simple_BEventArgs
@@ -127,10 +144,10 @@ Public Class SimpleBG
             Dim mySALT As String
             mySALT = ConnectandOpentdb.ReadSalt()
 
-            mypw = ConnectandOpentdb.asMD5(m_dialogowner.tb_password.Password + mySALT)
+            mypw = ConnectandOpentdb.asMD5(m_dialogowner.pswKennw.Password + mySALT)
             Dim iProfDetailNr As Integer = 0 'Startwert, falls es zu einem Fehler kommt bleibt das Programm auf der Anmeldeseite
             Try    'prüfe ob die Serververbindung funktionert
-                iProfDetailNr = winOeffnen.clientSvc.GetAllMyProfiles(m_dialogowner.tb_user.Text, mypw, False, 1) 'get last chosen lesson
+                iProfDetailNr = winOeffnen.clientSvc.GetAllMyProfiles(m_dialogowner.txtEmail.Text, mypw, False, 1) 'get last chosen lesson
             Catch
                 ' fehler im Verbindungsaufbau: die login-seite bleibt offen
             End Try
@@ -141,7 +158,7 @@ Public Class SimpleBG
             If iProfDetailNr < 1 Then  'user oder Passwort falsch
                 msgx = "User or Password not authorized"
             Else
-                Dim X = winOeffnen.clientSvc.GetSchuelerDaten(m_dialogowner.tb_user.Text, mypw, False, iProfDetailNr) 'get last chosen lesson
+                Dim X = winOeffnen.clientSvc.GetSchuelerDaten(m_dialogowner.txtEmail.Text, mypw, False, iProfDetailNr) 'get last chosen lesson
 
                 m_dialogowner.InstrInfo = iProfDetailNr & " - " & X
 

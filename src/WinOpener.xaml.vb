@@ -3,4 +3,6 @@
 ''' </summary>
 Partial Public Class WinOpener
 
+    Public clientSvc As TordeBexService.MuservSoapClient
+
 End Class
