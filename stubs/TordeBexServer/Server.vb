@@ -103,22 +103,23 @@ Public Class Server
         Dim email As String = arg("email"), password As String = arg("password")
         Dim known As Boolean = passwords.ContainsKey(email) AndAlso passwords(email) = password
         Dim asteacher As Boolean = arg("asteacher") = "true"
+        Dim refused As String = "Err: unknown e-mail or password"
+        Dim path As String = IO.Path.Combine(videoFolder, IO.Path.GetFileName(arg("FileName")))
         Dim result As Object
         Select Case operation
             Case "GetAllMyProfiles"
                 Dim mine As List(Of Profile) = ProfilesOf(email, asteacher)
                 Dim nr As Integer = CInt(arg("ProfDetailNr"))
-                result = If(Not known, "Err: unknown e-mail or password",
+                result = If(Not known, refused,
                             String.Join(SEP2, mine.Select(Function(p) p.ID & SEP1 & p.Name & SEP1 & p.Instrument)) & SEP3 &
                             StudentBlock(email, asteacher, If(nr >= 0 AndAlso nr < mine.Count, mine(nr).ID, -1)))
             Case "GetSchuelerDaten"
-                result = If(Not known, "Err: unknown e-mail or password", StudentBlock(email, asteacher, CInt(arg("iMyID"))))
+                result = If(Not known, refused, StudentBlock(email, asteacher, CInt(arg("iMyID"))))
             Case "UploadFile"
                 Dim student As Student = StudentsOf(email, asteacher, CInt(arg("iMyID"))).
                     FirstOrDefault(Function(s) s.Fields(0) = arg("iSchuelerID"))
                 result = known AndAlso student IsNot Nothing
                 If CBool(result) Then
-                    Dim path As String = IO.Path.Combine(videoFolder, IO.Path.GetFileName(arg("FileName")))
                     Dim offset As Long = CLng(arg("Offset"))
                     Using file As New IO.FileStream(path, If(offset = 0, IO.FileMode.Create, IO.FileMode.OpenOrCreate))
                         Dim buffer() As Byte = Convert.FromBase64String(arg("buffer"))
@@ -130,7 +131,6 @@ Public Class Server
                     student.Fields(5) = arg("msg")
                 End If
             Case "DownloadFile"
-                Dim path As String = IO.Path.Combine(videoFolder, IO.Path.GetFileName(arg("FileName")))
                 result = Nothing ' where the file is missing or read to its end
                 If IO.File.Exists(path) Then
                     Dim chunk(ChunkSize - 1) As Byte
