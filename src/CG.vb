@@ -57,7 +57,7 @@ Partial Public Class CG
     Public Shared ReadOnly Property ProfID As Integer
         Get
             ' 0 when no profile is selected; LoadLocalData then reads s_0.dat.
-            If i_AktProfNr = -1 Or i_AktProfNr > UBound(tMyProfs) Then
+            If i_AktProfNr = -1 OrElse i_AktProfNr > UBound(tMyProfs) Then
                 Return 0 ' not known
             Else
                 Return tMyProfs(i_AktProfNr).iID
@@ -279,7 +279,7 @@ Partial Public Class CG
         For i = start To UBound(tSchueler)
             If NeedUpload(i) Then Return i
         Next
-        For i = 0 To start - 1
+        For i = 0 To Math.Min(start - 1, UBound(tSchueler))
             If NeedUpload(i) Then Return i
         Next
         Return -1
@@ -293,7 +293,7 @@ Partial Public Class CG
         For i = start To UBound(tSchueler)
             If NeedDownload(i) Then Return i
         Next
-        For i = 0 To start - 1
+        For i = 0 To Math.Min(start - 1, UBound(tSchueler))
             If NeedDownload(i) Then Return i
         Next
         Return -1

@@ -71,7 +71,7 @@ Public Class MainWindow
             'Profile und Schueler synchronisieren
             UpdateProfAndSchuelerData()
         Catch ex As Exception
-
+            MsgBox(ex.Message, MsgBoxStyle.Critical)
         End Try
     End Sub
 
@@ -194,6 +194,11 @@ Public Class MainWindow
             'Beim BESCHÄNKTEN Modus direkt Upload durchführen (egal ob neuer Schueler oder nicht)...
             If CG.i_AppModus = 3 Then UploadAufNachfrage()
         Else
+            'Eine fehlgeschlagene Anmeldung hat die Listen geleert: lokale Daten neu einlesen
+            If CG.tSchueler Is Nothing Then
+                CG.SaveLocalData()
+                CG.LoadLocalData()
+            End If
             aktSchueler = CG.AktSchueler
             If aktSchueler.iID = 0 Then
                 CG.ProfileNr = -1
@@ -210,7 +215,7 @@ Public Class MainWindow
 
         Dim id As Integer = 0
         'Einstellungen anpassen... -1 default und wenn mehrere Profile, dann default -1...
-        If nr > -1 And nr <= UBound(CG.tMyProfs) Then id = CG.tMyProfs(nr).iID
+        If nr > -1 AndAlso nr <= UBound(CG.tMyProfs) Then id = CG.tMyProfs(nr).iID
 
         Dim filename As String = CG.s_DataFolderPath & "\s_" & id & ".dat"
 
@@ -263,10 +268,10 @@ Public Class MainWindow
         cboSchueler.Items.Clear()
         'Array evtl. aktualsieren
         CG.UpdateSchuelerPhasen()
+        If CG.tSchueler Is Nothing Then Exit Sub
+
         'nur Ausgabe wenn mehr als Leer-Item-Position vorhanden
         If UBound(CG.tSchueler) = 0 And CG.tSchueler(0).iID = 0 Then Exit Sub
-
-        If CG.tSchueler Is Nothing Then Exit Sub
 
         For i = 0 To UBound(CG.tSchueler)
             cboSchueler.Items.Add(CG.tSchueler(i))
@@ -425,7 +430,7 @@ Public Class MainWindow
         If sExtraVideoMsg = "" Then Return sMsg
         Dim zeilen() As String
         Dim msgBuild As New StringBuilder
-        zeilen = Split(sExtraVideoMsg, "'|'")
+        zeilen = Split(sExtraVideoMsg, vbLf)
         For Each linkTempl As String In zeilen
             msgBuild.AppendLine("<ul>")
             If linkTempl <> "" Then msgBuild.AppendLine("<li>" & linkTempl & "</li>")
@@ -863,12 +868,14 @@ Public Class MainWindow
         fi = New FileInfo(s_FilePath)
         If fi.Exists = False Then
             MsgBox(s_FilePath & " existiert nicht", MsgBoxStyle.Critical, "Fehler beim Upload")
+            e.Cancel = True
             Exit Sub
         End If
 
         FileSize = fi.Length
         If FileSize > 12000000 Then
             MsgBox(s_FilePath & " ist für den Upload zu groß", MsgBoxStyle.Critical, "Fehler beim Upload")
+            e.Cancel = True
             Exit Sub
         End If
 
@@ -917,6 +924,7 @@ Public Class MainWindow
 
             Catch ex As Exception
                 MsgBox(ex.Message, MsgBoxStyle.Critical, "Fehler beim Upload")
+                e.Cancel = True
             Finally
                 .Close()
             End Try
@@ -930,7 +938,7 @@ Public Class MainWindow
 
     Private Sub Upload_Completed(sender As Object, e As System.ComponentModel.RunWorkerCompletedEventArgs) Handles bw_Upload.RunWorkerCompleted
         Dim nr As Integer
-        If Not e.Cancelled Then
+        If Not e.Cancelled AndAlso e.Error Is Nothing Then
             'Lfd-Nr. lokal verwalten
             nr = CG.i_AktSchuelerUploadNr
             With CG.tSchueler(nr)
@@ -1026,7 +1034,7 @@ Public Class MainWindow
                 bw_Download.ReportProgress((pos / FileSize) * 100)
             End While
         Catch ex As Exception
-            lblInfo.Text = ex.Message
+            Throw 'Download_Completed zeigt den Fehler
         End Try
 
     End Sub
@@ -1040,7 +1048,7 @@ Public Class MainWindow
         Dim nr As Integer
         Dim bTeacher As Boolean
 
-        If Not e.Cancelled Then
+        If Not e.Cancelled AndAlso e.Error Is Nothing Then
             'LfdNr verwalten
             nr = CG.i_AktSchuelerDownloadNr
             With CG.tSchueler(nr)
@@ -1113,7 +1121,7 @@ Public Class MainWindow
             With CG.tSchueler(CG.SchuelerNr)
                 'bisherige Einträge mit neuem ergänzen
                 If .sZusatzLinks Is Nothing Then .sZusatzLinks = ""
-                .sZusatzLinks = .sZusatzLinks & "'|'" & s_Link
+                .sZusatzLinks = .sZusatzLinks & vbLf & s_Link
             End With
 
         Catch ex As Exception

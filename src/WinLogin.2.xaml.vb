@@ -79,10 +79,10 @@ Partial Public Class WinLogin
 
         Try
 
-            If Not WebServiceCanBeUsed() Then Return ""
+            If Not WebServiceCanBeUsed() Then Return 0
 
             If Not IsCorrectlyEMailAddress(email) Then
-                Return ""
+                Return 0
 
             End If
 
@@ -163,6 +163,10 @@ Partial Public Class WinLogin
 
     Private Sub TordeBexService_GetAllMyProfilesCompleted(ByVal sender As Object, ByVal e As TordeBexService.GetAllMyProfilesCompletedEventArgs)
 
+        If e.Error IsNot Nothing Then
+            lblInfo.Text = e.Error.Message
+            Return
+        End If
         Dim DS = e.Result
         Dim iProfiles = CG.SetData(DS, i_LoginModus <> 3)
 

@@ -40,16 +40,17 @@ Partial Public Class WinLogin
         End If
     End Sub
     Private Sub Aftermylogin(ByVal msg As String, ByVal win As WinOpener, ByVal login As WinLogin)
-        lblInfo.Text = msg
         If btnLogin.Dispatcher.CheckAccess = True Then
+            lblInfo.Text = msg
             btnLogin.IsEnabled = True
         Else
             'wird von einem anderen Thread aufgerufen
             Dim d As New AfterloginDelegate(AddressOf Aftermylogin)
             btnLogin.Dispatcher.Invoke(d, New Object() {msg, win, login})
+            Return
         End If
         If msg = "Login okay" Then
-            My.Windows.WinOpener = win
+            My.Windows.m_WinOpener = win
 
             StartmyWin(msg, win, login)
         End If
@@ -140,16 +141,18 @@ Public Class SimpleBG
 
 
             Dim mypw As String
+            Dim myemail As String = m_dialogowner.Dispatcher.Invoke(Function() m_dialogowner.txtEmail.Text)
 
             Dim mySALT As String
             mySALT = ConnectandOpentdb.ReadSalt()
 
-            mypw = ConnectandOpentdb.asMD5(m_dialogowner.pswKennw.Password + mySALT)
+            mypw = ConnectandOpentdb.asMD5(m_dialogowner.Dispatcher.Invoke(Function() m_dialogowner.pswKennw.Password) + mySALT)
             Dim iProfDetailNr As Integer = 0 'Startwert, falls es zu einem Fehler kommt bleibt das Programm auf der Anmeldeseite
             Try    'prüfe ob die Serververbindung funktionert
-                iProfDetailNr = winOeffnen.clientSvc.GetAllMyProfiles(m_dialogowner.txtEmail.Text, mypw, False, 1) 'get last chosen lesson
+                iProfDetailNr = winOeffnen.clientSvc.GetAllMyProfiles(myemail, mypw, False, 1) 'get last chosen lesson
             Catch
-                ' fehler im Verbindungsaufbau: die login-seite bleibt offen
+                ' fehler im Verbindungsaufbau: weiter zum äußeren Catch, die login-seite bleibt offen
+                Throw
             End Try
 
             Debug.Print("iProfDetailNr =" + CStr(iProfDetailNr))
@@ -158,7 +161,7 @@ Public Class SimpleBG
             If iProfDetailNr < 1 Then  'user oder Passwort falsch
                 msgx = "User or Password not authorized"
             Else
-                Dim X = winOeffnen.clientSvc.GetSchuelerDaten(m_dialogowner.txtEmail.Text, mypw, False, iProfDetailNr) 'get last chosen lesson
+                Dim X = winOeffnen.clientSvc.GetSchuelerDaten(myemail, mypw, False, iProfDetailNr) 'get last chosen lesson
 
                 m_dialogowner.InstrInfo = iProfDetailNr & " - " & X
 

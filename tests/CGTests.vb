@@ -26,9 +26,11 @@ Public Class CGTests
     <Fact>
     Public Sub SetData_ErrorAndEmptyText_GiveZeroAndClearTheLists()
         CG.SetData(Profs & CG.SEP3 & Students, True)
+        CG.ProfileNr = -1
         Assert.Equal(0, CG.SetData("Err: unknown e-mail or password", True))
         Assert.Null(CG.tMyProfs)
         Assert.Null(CG.tSchueler)
+        Assert.Equal(0, CG.ProfID) ' private mode, no profile list
         Assert.Equal(0, CG.SetData("", True))
         ' An empty s_N.dat, as SetProfileNr creates it, leaves the single empty entry.
         Assert.Equal(0, CG.SetSchueler(""))
@@ -96,6 +98,11 @@ Public Class CGTests
         Assert.Equal(2, CG.GetNextDownloadNr())
         CG.LfdNrLocal(1) = 2
         CG.LfdNrLocal(3) = 2
+        Assert.Equal(-1, CG.GetNextUploadNr())
+        Assert.Equal(-1, CG.GetNextDownloadNr())
+        ' Pointers left past the end of a list that was reloaded shorter
+        CG.i_AktSchuelerUploadNr = 9
+        CG.i_AktSchuelerDownloadNr = 9
         Assert.Equal(-1, CG.GetNextUploadNr())
         Assert.Equal(-1, CG.GetNextDownloadNr())
     End Sub
