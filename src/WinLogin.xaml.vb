@@ -150,9 +150,11 @@ Public Class SimpleBG
             Dim iProfDetailNr As Integer = 0 'Startwert, falls es zu einem Fehler kommt bleibt das Programm auf der Anmeldeseite
             Try    'prüfe ob die Serververbindung funktionert
                 iProfDetailNr = winOeffnen.clientSvc.GetAllMyProfiles(myemail, mypw, False, 1) 'get last chosen lesson
-            Catch
+            Catch ex As Exception When TypeOf ex Is ServiceModel.CommunicationException OrElse TypeOf ex Is TimeoutException
                 ' fehler im Verbindungsaufbau: weiter zum äußeren Catch, die login-seite bleibt offen
                 Throw
+            Catch
+                ' andere Fehler: iProfDetailNr bleibt 0, die login-seite bleibt offen
             End Try
 
             Debug.Print("iProfDetailNr =" + CStr(iProfDetailNr))
