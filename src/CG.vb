@@ -1,7 +1,7 @@
 Partial Public Class CG
     ''' <summary>
-    ''' Registry app and section names under which GetSetting finds the saved profile and student
-    ''' indexes.
+    ''' Registry app and section names under which the program keeps its settings: the login data
+    ''' and the saved profile and student indexes.
     ''' </summary>
     Public Const APPNAME As String = "lorlenor"
     Public Const APPSECTION As String = "VelvevikMML"

@@ -64,9 +64,9 @@ Public Class MainWindow
 
     Private Sub GetData()
         Try
-            CG.s_MyEmail = GetSetting("lorlenor", "VelvevikMML", "email", "")
-            CG.s_MyPassw = CG.TextEncode(GetSetting("lorlenor", "VelvevikMML", "password", ""), True)
-            CG.b_Lehrer = GetSetting("lorlenor", "VelvevikMML", "teacher", "False")
+            CG.s_MyEmail = GetSetting(CG.APPNAME, CG.APPSECTION, "email", "")
+            CG.s_MyPassw = CG.TextEncode(GetSetting(CG.APPNAME, CG.APPSECTION, "password", ""), True)
+            CG.b_Lehrer = GetSetting(CG.APPNAME, CG.APPSECTION, "teacher", "False")
             CG.LoadLocalData()
             'Profile und Schueler synchronisieren
             UpdateProfAndSchuelerData()
@@ -228,7 +228,7 @@ Public Class MainWindow
 
         offset = CG.SetSchueler(rawData)
 
-        SaveSetting("lorlenor", "VelvevikMML", "profnr", nr)
+        SaveSetting(CG.APPNAME, CG.APPSECTION, "profnr", nr)
         UpdateProfAndSchuelerData()
         CG.ProfileNr = nr
         CG.SchuelerNr = 0
