@@ -140,14 +140,14 @@ Partial Public Class CG
     Public Shared Function GetAppModus() As Short
         If My.Computer.Network.IsAvailable Then
             If NeededUploads() > 0 Then
-                Return 3 ' Upload
+                Return LoginModes.ONLINE_POST
             End If
-            Return 1 ' Download
+            Return LoginModes.ONLINE_GET
         End If
         If tSchueler Is Nothing Then
-            Return 0 ' Neutral
+            Return LoginModes.OFFLINE_RECORD
         End If
-        Return 2 ' Offline
+        Return LoginModes.OFFLINE_PROCESS
     End Function
 
     Public Shared Function SchuelerDatenUpdate(ByRef t As SchuelerDatenType, ByVal msg As String) As Boolean

@@ -190,9 +190,9 @@ Public Class MainWindow
             UpdateProfAndSchuelerData()
 
             ' Neue Schüler-Daten einlesen wenn GastModus: Dann EINEN NEUEN SCHÜLER ZUM DOWNLOAD HOLEN
-            If CG.i_AppModus = 1 Then Download()
+            If CG.i_AppModus = LoginModes.ONLINE_GET Then Download()
             'Beim BESCHÄNKTEN Modus direkt Upload durchführen (egal ob neuer Schueler oder nicht)...
-            If CG.i_AppModus = 3 Then UploadAufNachfrage()
+            If CG.i_AppModus = LoginModes.ONLINE_POST Then UploadAufNachfrage()
         Else
             'Eine fehlgeschlagene Anmeldung hat die Listen geleert: lokale Daten neu einlesen
             If CG.tSchueler Is Nothing Then

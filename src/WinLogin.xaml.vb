@@ -91,7 +91,7 @@ Partial Public Class WinLogin
             DoEvents()
 
             Dim DS As String = ws_VM.GetAllMyProfiles(email, password, asteacher, CG.ProfileNr)
-            iProfiles = CG.SetData(DS, i_LoginModus <> 3)
+            iProfiles = CG.SetData(DS, i_LoginModus <> LoginModes.ONLINE_POST)
 
             Dim isteacher As Boolean = rbtLehrer.IsChecked
             CG.b_Lehrer = isteacher
@@ -168,7 +168,7 @@ Partial Public Class WinLogin
             Return
         End If
         Dim DS = e.Result
-        Dim iProfiles = CG.SetData(DS, i_LoginModus <> 3)
+        Dim iProfiles = CG.SetData(DS, i_LoginModus <> LoginModes.ONLINE_POST)
 
         lblInfo.Text = "Anmeldung mit " & CStr(iProfiles) & " Profilen abgeschlossen."
 
