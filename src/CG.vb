@@ -153,7 +153,7 @@ Partial Public Class CG
     Public Shared Function SchuelerDatenUpdate(ByRef t As SchuelerDatenType, ByVal msg As String) As Boolean
         Dim server, local As Integer
         server = t.iLfdNr
-        local = CInt(LfdNrLocal(t.iID))
+        local = LfdNrLocal(t.iID)
         t.sMsg = msg
         ' Local ahead of server means an upload is still pending. sMsg is already set, but the
         ' number stays unchanged.
@@ -382,7 +382,7 @@ Partial Public Class CG
         ' Returns the profile result; the student result is discarded.
         res = SetMyProfiles(s_profs)
         If mitSchuelerData Then
-            Dim x As Integer = SetSchueler(s_schueler)
+            SetSchueler(s_schueler)
         End If
 
         Return res
@@ -485,8 +485,7 @@ Partial Public Class CG
                 sb.AppendLine(key & ";" & di_LfdNrLocal(key))
             Next
         End If
-        Dim tmpLfdNr As String = sb.ToString
-        IO.File.WriteAllText(folder & "\LfdNr.dat", tmpLfdNr, System.Text.Encoding.Default)
+        IO.File.WriteAllText(folder & "\LfdNr.dat", sb.ToString, System.Text.Encoding.Default)
         '
         Return True
     End Function

@@ -19,7 +19,6 @@ Public Class MainWindow
     Private WithEvents timPlayRecControll As DispatcherTimer
     Private i_PlayRecMode As Short                          '0=none / 1=Player  / 2=Pause / 3=Record / 4=Wait
     Private i_RecTimerTicks As Short
-    Private i_TimerPulse As Integer
     Private b_NoEvent As Boolean
 
     Private Sub MainWindow_Initialized(sender As System.Object, e As System.EventArgs) Handles Me.Initialized
@@ -177,8 +176,7 @@ Public Class MainWindow
     Private Sub Login()
         Dim nDiag As New WinLogin
         nDiag.Topmost = True
-        Dim res As Boolean? = True
-        res = nDiag.ShowDialog
+        Dim res As Boolean? = nDiag.ShowDialog
         Dim aktSchueler As SchuelerDatenType
         If res Then
             CG.i_AppModus = nDiag.LoginModus
@@ -211,8 +209,6 @@ Public Class MainWindow
 
     'Neue Schüler auf betreffendes Profil-Schueler setzen
     Private Sub SetProfileNr(ByVal nr As Integer)
-        Dim offset As Integer
-
         Dim id As Integer = 0
         'Einstellungen anpassen... -1 default und wenn mehrere Profile, dann default -1...
         If nr > -1 AndAlso nr <= UBound(CG.tMyProfs) Then id = CG.tMyProfs(nr).iID
@@ -226,7 +222,7 @@ Public Class MainWindow
         'Profil-Schueler aktualisieren
         Dim rawData As String = IO.File.ReadAllText(filename, System.Text.Encoding.Default)
 
-        offset = CG.SetSchueler(rawData)
+        CG.SetSchueler(rawData)
 
         SaveSetting(CG.APPNAME, CG.APPSECTION, "profnr", nr)
         UpdateProfAndSchuelerData()
@@ -247,12 +243,9 @@ Public Class MainWindow
 
     Private Sub FillListProfiles()
         Dim i As Integer
-        Dim bTest As Boolean
         cboProfiles.Items.Clear()
 
-        bTest = CG.tMyProfs Is Nothing
-
-        If Not bTest Then
+        If CG.tMyProfs IsNot Nothing Then
             For i = 0 To UBound(CG.tMyProfs)
                 cboProfiles.Items.Add(CG.tMyProfs(i))
             Next
@@ -436,8 +429,7 @@ Public Class MainWindow
             If linkTempl <> "" Then msgBuild.AppendLine("<li>" & linkTempl & "</li>")
             msgBuild.AppendLine("</ul>")
         Next
-        Dim ExtraMsg As String = msgBuild.ToString
-        Return sMsg & ExtraMsg
+        Return sMsg & msgBuild.ToString
     End Function
     
     'Den Protokoll-Text für einen betreffenden Schueler aus den Web-Inhalten bauen...
@@ -496,7 +488,6 @@ Public Class MainWindow
 
 
     Private Function GetBrowserFileOhneEndung(t As SchuelerDatenType) As String
-        Dim id As Integer = t.iID
         Return CG.s_DataFolderPath & "\p_" & t.iID
     End Function
 
@@ -692,14 +683,12 @@ Public Class MainWindow
 
     Private Sub ChangeMediaVolume(ByVal sender As Object,
                                   ByVal args As RoutedPropertyChangedEventArgs(Of Double))
-        Player.Volume = Convert.ToDouble(volumeSlider.Value)
+        Player.Volume = volumeSlider.Value
     End Sub
 
     Private Sub ChangeMediaSpeedRatio(ByVal sender As Object,
                                       ByVal args As RoutedPropertyChangedEventArgs(Of Double))
-        Dim dValue As Double
-        dValue = speedRatioSlider.Value / 100
-        Player.SpeedRatio = dValue
+        Player.SpeedRatio = speedRatioSlider.Value / 100
     End Sub
 
     Private Sub SeekToMediaPosition(ByVal sender As Object,
@@ -1046,7 +1035,6 @@ Public Class MainWindow
 
     Private Sub Download_Completed(sender As Object, e As System.ComponentModel.RunWorkerCompletedEventArgs) Handles bw_Download.RunWorkerCompleted
         Dim nr As Integer
-        Dim bTeacher As Boolean
 
         If Not e.Cancelled AndAlso e.Error Is Nothing Then
             'LfdNr verwalten
@@ -1060,8 +1048,7 @@ Public Class MainWindow
             UpdateProfAndSchuelerData()
 
             wbrContent.Refresh(True)
-            bTeacher = CG.b_Lehrer
-            If Not bTeacher Then PlayVideo(CG.GetVideoFileName(CG.AktSchueler))
+            If Not CG.b_Lehrer Then PlayVideo(CG.GetVideoFileName(CG.AktSchueler))
 
             If Not Download() Then
                 lblInfo.Text = "Download beendet"

@@ -167,10 +167,8 @@ Public Class SimpleBG
 
                 m_dialogowner.InstrInfo = iProfDetailNr & " - " & X
 
-                If True Then
-                    'erstmal alles auf englisch
-                    msgx = "Login okay"
-                End If
+                'erstmal alles auf englisch
+                msgx = "Login okay"
             End If
 
             RaiseEvent TriggerEvent(Me, New Simple_BEventArgs(msgx, winOeffnen, m_dialogowner))

@@ -199,8 +199,7 @@ Partial Public Class WinLogin
     Private Sub DoEvents()
 
         'Application.DoEvents() = VB6
-        Dim lambdaExpression As Func(Of Integer) = Function() 0
-        Me.Dispatcher.Invoke(System.Windows.Threading.DispatcherPriority.Background, lambdaExpression)
+        Me.Dispatcher.Invoke(System.Windows.Threading.DispatcherPriority.Background, New Func(Of Integer)(Function() 0))
 
     End Sub
 
