@@ -64,19 +64,19 @@ Partial Public Class WinLogin
 
     End Sub
 
-    Private Sub tb_user_PreviewKeyDown(sender As Object, e As KeyEventArgs)
+    Private Sub txtEmail_PreviewKeyDown(sender As Object, e As KeyEventArgs)
         If e.Key = Key.Enter Then
             pswKennw.Focus()
         End If
     End Sub
 
-    Private Sub tb_password_PreviewKeyDown(sender As Object, e As KeyEventArgs)
+    Private Sub pswKennw_PreviewKeyDown(sender As Object, e As KeyEventArgs)
         If e.Key = Key.Enter Then
             rbtSchueler.Focus()
         End If
     End Sub
 
-    Private Sub tb_height_PreviewKeyDown(sender As Object, e As KeyEventArgs)
+    Private Sub rbtSchueler_PreviewKeyDown(sender As Object, e As KeyEventArgs)
         If e.Key = Key.Enter Then
             btnLogin.Focus()
             btOK_Click(Me, New EventArgs)
@@ -87,7 +87,7 @@ End Class
 #Region "asychronous login"
 Module ConnectandOpentdb
 
-    Function Mythread() As TordeBexService.MuservSoapClient
+    Function NewClient() As TordeBexService.MuservSoapClient
         Return New TordeBexService.MuservSoapClient
     End Function
 
@@ -137,7 +137,7 @@ Public Class SimpleBG
     Dim msgx As String
     Public Sub DoBackGround()
         Try
-            winOeffnen.clientSvc = ConnectandOpentdb.Mythread()
+            winOeffnen.clientSvc = ConnectandOpentdb.NewClient()
 
 
             Dim mypw As String
@@ -163,9 +163,9 @@ Public Class SimpleBG
             If iProfDetailNr < 1 Then  'user oder Passwort falsch
                 msgx = "User or Password not authorized"
             Else
-                Dim X = winOeffnen.clientSvc.GetSchuelerDaten(myemail, mypw, False, iProfDetailNr) 'get last chosen lesson
+                Dim schuelerDaten = winOeffnen.clientSvc.GetSchuelerDaten(myemail, mypw, False, iProfDetailNr) 'get last chosen lesson
 
-                m_dialogowner.InstrInfo = iProfDetailNr & " - " & X
+                m_dialogowner.InstrInfo = iProfDetailNr & " - " & schuelerDaten
 
                 'erstmal alles auf englisch
                 msgx = "Login okay"
@@ -180,8 +180,8 @@ Public Class SimpleBG
     End Sub
 
     Public Sub ExecuteAsync()
-        Dim thecrunch As New SimpleBGDelegate(AddressOf DoBackGround)
-        thecrunch.BeginInvoke(Nothing, Nothing)
+        Dim backgroundWork As New SimpleBGDelegate(AddressOf DoBackGround)
+        backgroundWork.BeginInvoke(Nothing, Nothing)
     End Sub
 
 End Class

@@ -90,8 +90,8 @@ Partial Public Class WinLogin
 
             DoEvents()
 
-            Dim DS As String = ws_VM.GetAllMyProfiles(email, password, asteacher, CG.ProfileNr)
-            iProfiles = CG.SetData(DS, i_LoginModus <> LoginModes.ONLINE_POST)
+            Dim serverData As String = ws_VM.GetAllMyProfiles(email, password, asteacher, CG.ProfileNr)
+            iProfiles = CG.SetData(serverData, i_LoginModus <> LoginModes.ONLINE_POST)
 
             Dim isteacher As Boolean = rbtLehrer.IsChecked
             CG.b_Lehrer = isteacher
@@ -167,8 +167,8 @@ Partial Public Class WinLogin
             lblInfo.Text = e.Error.Message
             Return
         End If
-        Dim DS = e.Result
-        Dim iProfiles = CG.SetData(DS, i_LoginModus <> LoginModes.ONLINE_POST)
+        Dim serverData = e.Result
+        Dim iProfiles = CG.SetData(serverData, i_LoginModus <> LoginModes.ONLINE_POST)
 
         lblInfo.Text = "Anmeldung mit " & CStr(iProfiles) & " Profilen abgeschlossen."
 
