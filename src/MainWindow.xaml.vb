@@ -646,7 +646,6 @@ Public Class MainWindow
                 Player.Pause()
                 btnPlay.Visibility = Visibility.Visible
                 btnPause.Visibility = Visibility.Collapsed
-                Player.Pause()
         End Select
         speedRatioSlider.Value = 100
         i_PlayRecMode = mode
