@@ -84,7 +84,7 @@ Partial Public Class WinLogin
     End Sub
 End Class
 
-#Region "asychronous login"
+#Region "asynchronous login"
 Module ConnectandOpentdb
 
     Function NewClient() As TordeBexService.MuservSoapClient
