@@ -988,42 +988,38 @@ Public Class MainWindow
     End Function
 
     Private Sub Download_DoWork(sender As Object, e As System.ComponentModel.DoWorkEventArgs) Handles bw_Download.DoWork
-        Try
-            Dim tSchuelerNr As Integer
-            Dim s_Filename As String
-            Dim s_Filepath As String
-            Dim FileSize As Integer
+        Dim tSchuelerNr As Integer
+        Dim s_Filename As String
+        Dim s_Filepath As String
+        Dim FileSize As Integer
 
-            tSchuelerNr = CG.i_AktSchuelerDownloadNr
+        tSchuelerNr = CG.i_AktSchuelerDownloadNr
 
-            s_Filename = CG.GetVideoFileName(CG.tSchueler(tSchuelerNr), False)
-            If s_Filename Is Nothing Then Exit Sub
-            FileSize = CG.tSchueler(tSchuelerNr).iFileSize
-            s_Filepath = Path.Combine(CG.s_VideoFolderPath, s_Filename)
+        s_Filename = CG.GetVideoFileName(CG.tSchueler(tSchuelerNr), False)
+        If s_Filename Is Nothing Then Exit Sub
+        FileSize = CG.tSchueler(tSchuelerNr).iFileSize
+        s_Filepath = Path.Combine(CG.s_VideoFolderPath, s_Filename)
 
-            Dim pos As Integer = 0
+        Dim pos As Integer = 0
 
-            Dim MySoap As New TordeBexService.MuservSoapClient
+        Dim MySoap As New TordeBexService.MuservSoapClient
 
-            'Leere Datei erstellen (eigentlich zum schreiben öffnen)
-            File.Create(s_Filepath).Close()
+        'Leere Datei erstellen (eigentlich zum schreiben öffnen)
+        File.Create(s_Filepath).Close()
 
-            While pos <> FileSize
-                Dim chunk() As Byte = MySoap.DownloadFile(s_Filename, pos, FileSize) 'WebService!
+        While pos <> FileSize
+            Dim chunk() As Byte = MySoap.DownloadFile(s_Filename, pos, FileSize) 'WebService!
 
-                If chunk Is Nothing Then Throw New Exception("Download-Fehler")
+            If chunk Is Nothing Then Throw New Exception("Download-Fehler")
 
-                Using dlFile As New FileStream(s_Filepath, FileMode.Open, FileAccess.ReadWrite, FileShare.Read)
-                    dlFile.Seek(pos, SeekOrigin.Begin)
-                    dlFile.Write(chunk, 0, chunk.Length)
-                End Using
+            Using dlFile As New FileStream(s_Filepath, FileMode.Open, FileAccess.ReadWrite, FileShare.Read)
+                dlFile.Seek(pos, SeekOrigin.Begin)
+                dlFile.Write(chunk, 0, chunk.Length)
+            End Using
 
-                pos = pos + chunk.Length
-                bw_Download.ReportProgress((pos / FileSize) * 100)
-            End While
-        Catch ex As Exception
-            Throw 'Download_Completed zeigt den Fehler
-        End Try
+            pos = pos + chunk.Length
+            bw_Download.ReportProgress((pos / FileSize) * 100)
+        End While
 
     End Sub
 
